@@ -55,6 +55,7 @@ namespace CalleTix
             oMailMessage.Subject = this.Subject;
             oMailMessage.BodyEncoding = System.Text.Encoding.UTF8;
             oMailMessage.SubjectEncoding = System.Text.Encoding.UTF8;
+            if (!string.IsNullOrEmpty(this.BCCEmail)) oMailMessage.Bcc.Add(this.BCCEmail);
 
             foreach (var sAttachment in this.AttachmentList)
             {

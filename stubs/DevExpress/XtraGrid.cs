@@ -4,6 +4,7 @@ using System;
 using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
+using System.Linq;
 using System.Windows.Forms;
 using DevExpress.XtraGrid.Columns;
 using DevExpress.XtraGrid.Views.Base;
@@ -136,13 +137,19 @@ namespace DevExpress.XtraGrid.Views.Grid
         /// <summary>Puts each column's options on the grid's column of the same field.</summary>
         internal void ApplyColumns()
         {
-            foreach (DataGridViewColumn shown in GridControl.Grid.Columns)
+            DataGridViewColumnCollection grid = GridControl.Grid.Columns;
+            foreach (DataGridViewColumn shown in new List<DataGridViewColumn>(grid.Cast<DataGridViewColumn>()))
             {
                 GridColumn column = Columns[shown.DataPropertyName];
                 shown.ReadOnly = column.OptionsColumn.ReadOnly;
                 shown.Visible = column.VisibleIndex != -1;
-                if (column.VisibleIndex >= 0) shown.DisplayIndex = Math.Min(column.VisibleIndex, GridControl.Grid.Columns.Count - 1);
+                if (column.VisibleIndex >= 0 && shown.Index != Math.Min(column.VisibleIndex, grid.Count - 1))
+                {
+                    grid.Remove(shown);
+                    grid.Insert(Math.Min(column.VisibleIndex, grid.Count), shown);
+                }
             }
+            for (int i = 0; i < grid.Count; i++) grid[i].DisplayIndex = i;
         }
     }
 
