@@ -164,7 +164,7 @@ namespace TordeDorNetworkService
 
             // Splitting on both CR and LF with empty entries removed handles CRLF and bare LF
             // files alike, but blank lines no longer count as positions.
-            _strTokens = _strData.Split(System.Environment.NewLine.ToCharArray(), System.StringSplitOptions.RemoveEmptyEntries);
+            _strTokens = _strData.Split(new[] { '\r', '\n' }, System.StringSplitOptions.RemoveEmptyEntries);
 
             // A file with fewer than two non-empty lines throws here.
             _reportType = _strTokens[0];
@@ -185,13 +185,13 @@ namespace TordeDorNetworkService
                 if (_strLine.StartsWith("EntityCodeT=")) _strEntityCodeTo = _strTokens[_i2].Substring(_i1);
                 if (_strLine.StartsWith("PeriodFrom=")) _PeriodFrom = _strTokens[_i2].Substring(_i1);
                 if (_strLine.StartsWith("PeriodTo=")) _PeriodTo = _strTokens[_i2].Substring(_i1);
-                if (_strLine.StartsWith("DetailedList=")) Int32.TryParse(_strTokens[_i2].Substring(_i1), out _detailedList);
-                if (_strLine.StartsWith("Totalise=")) Int32.TryParse(_strTokens[_i2].Substring(_i1), out _totalize);
-                if (_strLine.StartsWith("OutstandingOnly=")) Int32.TryParse(_strTokens[_i2].Substring(_i1), out _openOnly);
+                if (_strLine.StartsWith("DetailedList=")) _detailedList = Int32.TryParse(_strTokens[_i2].Substring(_i1), out _detailedList) ? _detailedList : -1;
+                if (_strLine.StartsWith("Totalise=")) _totalize = Int32.TryParse(_strTokens[_i2].Substring(_i1), out _totalize) ? _totalize : -1;
+                if (_strLine.StartsWith("OutstandingOnly=")) _openOnly = Int32.TryParse(_strTokens[_i2].Substring(_i1), out _openOnly) ? _openOnly : -1;
                 if (_strLine.StartsWith("SortEntity=")) _SortEntity = _strTokens[_i2].Substring(_i1);
                 if (_strLine.StartsWith("SortTransactions=")) _SortTransactions = _strTokens[_i2].Substring(_i1);
-                if (_strLine.StartsWith("NewPagePerClient=")) Int32.TryParse(_strTokens[_i2].Substring(_i1), out _NewPagePerClient);
-                if (_strLine.StartsWith("AlignDescription=")) Int32.TryParse(_strTokens[_i2].Substring(_i1), out _AlignDescription);
+                if (_strLine.StartsWith("NewPagePerClient=")) _NewPagePerClient = Int32.TryParse(_strTokens[_i2].Substring(_i1), out _NewPagePerClient) ? _NewPagePerClient : -1;
+                if (_strLine.StartsWith("AlignDescription=")) _AlignDescription = Int32.TryParse(_strTokens[_i2].Substring(_i1), out _AlignDescription) ? _AlignDescription : -1;
                 if (_strLine.StartsWith("FirstPeriodPrev=")) _FirstPeriodPrev = _strTokens[_i2].Substring(_i1);
                 _i2 += 1;
             }
