@@ -23,7 +23,28 @@ namespace TordeDorNetworkService.Tests
             if (writeSettings) File.WriteAllText(Settings, "<?xml version='1.0' encoding='UTF-8' ?><PAService><NetworkPath>" + Watched + "</NetworkPath></PAService>");
             Process.Start(new ProcessStartInfo("mono-service", "-d:" + Working + " -l:" + lockFile + " " + Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TordeDorNetworkService.exe")) { UseShellExecute = false }).WaitForExit();
             Assert.True(WaitFor(() => File.Exists(lockFile)));
-            Thread.Sleep(500);
+            if (!writeSettings)
+            {
+                Assert.True(WaitFor(() => File.Exists(Settings)));
+                return;
+            }
+            // Watching has begun once the service holds an inotify instance (Mono's folder watcher).
+            string pid = File.ReadAllText(lockFile).Trim();
+            bool watching = WaitFor(() =>
+            {
+                using (Process list = Process.Start(new ProcessStartInfo("ls", "-l /proc/" + pid + "/fd") { UseShellExecute = false, RedirectStandardOutput = true }))
+                    return list.StandardOutput.ReadToEnd().Contains("inotify");
+            });
+            if (!watching) Stop();
+            Assert.True(watching);
+            Thread.Sleep(200);
+        }
+
+        /// <summary>Drops a file into the watched folder whole, as a client's copy does: written aside, then renamed.</summary>
+        public void Drop(string name, string content)
+        {
+            File.WriteAllText(Path.Combine(Watched, name + ".part"), content);
+            File.Move(Path.Combine(Watched, name + ".part"), Path.Combine(Watched, name));
         }
 
         public static string NewFolder()
@@ -60,7 +81,7 @@ namespace TordeDorNetworkService.Tests
             Assert.Equal("", new System.Xml.XmlDocument { InnerXml = File.ReadAllText(RunningService.Settings) }.SelectSingleNode("//PAService/NetworkPath").InnerText.Trim());
             using (RunningService service = new RunningService())
             {
-                File.WriteAllText(Path.Combine(service.Watched, "TordeDorTestService.txt"), "test");
+                service.Drop("TordeDorTestService.txt", "test");
                 Assert.True(RunningService.WaitFor(() => File.Exists(Path.Combine(service.Watched, "TordeDorTestServiceOK.txt"))));
             }
         }
@@ -71,7 +92,7 @@ namespace TordeDorNetworkService.Tests
             using (RunningService service = new RunningService())
             {
                 File.WriteAllText(Path.Combine(service.Watched, "TordeDorTestServiceOK.txt"), "old");
-                File.WriteAllText(Path.Combine(service.Watched, "TordeDorTestService.txt"), "new");
+                service.Drop("TordeDorTestService.txt", "new");
                 Assert.True(RunningService.WaitFor(() => !File.Exists(Path.Combine(service.Watched, "TordeDorTestService.txt"))));
                 Assert.Equal("new", File.ReadAllText(Path.Combine(service.Watched, "TordeDorTestServiceOK.txt")));
             }
@@ -82,7 +103,7 @@ namespace TordeDorNetworkService.Tests
         {
             using (RunningService service = new RunningService())
             {
-                File.WriteAllText(Path.Combine(service.Watched, "TordeDorCommand1.txt"),
+                service.Drop("TordeDorCommand1.txt",
                     "HistorySuppliers\r\nDataFile=/data/2026.df1\r\nBookyear=2026\r\nEntityCodeFrom=S001\r\nEntityCodeT=S999\r\nPeriodFrom=1\r\nPeriodTo=12\r\n");
                 string result = Path.Combine(service.Working, "TordeDorCommand1.txt");
                 Assert.True(RunningService.WaitFor(() => File.Exists(result) && new FileInfo(result).Length > 0));
@@ -99,7 +120,7 @@ namespace TordeDorNetworkService.Tests
         {
             RunningService service = new RunningService();
             Assert.True(service.Stop());
-            File.WriteAllText(Path.Combine(service.Watched, "TordeDorTestService.txt"), "test");
+            service.Drop("TordeDorTestService.txt", "test");
             Thread.Sleep(1000);
             Assert.False(File.Exists(Path.Combine(service.Watched, "TordeDorTestServiceOK.txt")));
         }

@@ -149,7 +149,7 @@ namespace SELBENOR.TordeDorTool
                     else
                         sVal = sVal.Replace(".", "$") ;//decimal separator
 
-                    sVal = sVal.Replace(".", "").Replace(",", ".");
+                    sVal = sVal.Replace(".", "").Replace(",", "");
 
                     double d;
                     // The "$" placeholder is swapped for the current culture's decimal separator,

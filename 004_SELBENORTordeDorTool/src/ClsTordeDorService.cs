@@ -79,8 +79,9 @@ namespace SELBENOR.TordeDorTool
             {
                 OpenOdbcConnection();            
                 OdbcDataAdapter adapter = new OdbcDataAdapter(sqlStatement, odbcConnection);
-                dataTable = new DataTable();
-                adapter.Fill(dataTable);
+                DataTable filledTable = new DataTable();
+                adapter.Fill(filledTable);
+                dataTable = filledTable;
                 // Skipped when Fill throws, so the connection can stay open until the next
                 // OpenOdbcConnection closes it.
                 CloseOdbcConnection();
