@@ -9,8 +9,9 @@ driver=$(dpkg -L libsqliteodbc | grep '/libsqlite3odbc\.so$')
 printf '[OMNIS ODBC Driver]\nDescription=Stand-in for the Omnis ODBC driver (SQLite datafiles)\nDriver=%s\n' "$driver" > /tmp/omnis-odbc-driver.ini
 odbcinst -i -d -r < /tmp/omnis-odbc-driver.ini >/dev/null
 gcc -shared -fPIC -o /usr/local/lib/libomnisfiledsn.so "$here/filedsn.c" -Wl,--no-as-needed -lodbc -ldl
-mkdir -p "$HOME/.mono"
-cat > "$HOME/.mono/config" <<CONFIG
+home=${HOME:-$(getent passwd "$(id -u)" | cut -d: -f6)}
+mkdir -p "$home/.mono"
+cat > "$home/.mono/config" <<CONFIG
 <configuration>
   <dllmap dll="libodbc.so.2" target="/usr/local/lib/libomnisfiledsn.so"/>
 </configuration>
