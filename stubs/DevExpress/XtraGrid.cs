@@ -99,6 +99,8 @@ namespace DevExpress.XtraGrid.Views.Grid
             get { return base.GridControl; }
             set
             {
+                // The designer sets it after MainView already did; the columns are hooked once.
+                if (base.GridControl == value) return;
                 base.GridControl = value;
                 value.Grid.DataBindingComplete += (s, e) => { if (value.MainView == this) ApplyColumns(); };
             }
