@@ -403,8 +403,8 @@ namespace CalleTix
 
             //Init mailtexts
             clsMailTexts clMailTexts = new clsMailTexts();
-            clMailTexts.CreateDefaultXML(fi.DirectoryName + @"\" + @"PAReminderMailTexts.XML");
-            clMailTexts.ReadXML(fi.DirectoryName + @"\" + @"PAReminderMailTexts.XML");
+            clMailTexts.CreateDefaultXML(fi.DirectoryName + @"\" + @"PAReminderMailTexts.xml");
+            clMailTexts.ReadXML(fi.DirectoryName + @"\" + @"PAReminderMailTexts.xml");
             
             foreach (DataRow myrow in _clsReminders.DtReminders.Rows)
             {

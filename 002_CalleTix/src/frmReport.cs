@@ -25,7 +25,11 @@ namespace CalleTix
             Controls.Add(textBoxLetter);
             ClientSize = new Size(700, 600);
             Text = "Reminder";
-            Load += (sender, e) => textBoxLetter.Lines = LetterLines().ToArray();
+            Load += (sender, e) =>
+            {
+                textBoxLetter.Lines = LetterLines().ToArray();
+                textBoxLetter.Select(0, 0);
+            };
         }
 
         public DataTable DtCompany { get; set; }
@@ -50,11 +54,11 @@ namespace CalleTix
                      client["Postcode"] + " " + client["City"], client["Country"]);
             lines.Add("");
             AddLines(lines, "", text["Heading"], "", text["HeadingText"], "");
-            lines.Add(string.Format("{0,-12} {1,-10} {2,-10} {3,-22} {4,12} {5,12}", "InvoiceDocNbr", "Date", "DueDate", "Description", "AmountToPay", "AmountExpired"));
+            lines.Add(string.Format("{0,-13} {1,-10} {2,-10} {3,-22} {4,12} {5,13}", "InvoiceDocNbr", "Date", "DueDate", "Description", "AmountToPay", "AmountExpired"));
             foreach (DataRow invoice in DtInvoices.Rows)
-                lines.Add(string.Format("{0,-12} {1,-10} {2,-10} {3,-22} {4,12:N2} {5,12:N2}", invoice["InvoiceDocNbr"], invoice["Date"], invoice["DueDate"],
+                lines.Add(string.Format("{0,-13} {1,-10} {2,-10} {3,-22} {4,12:N2} {5,13:N2}", invoice["InvoiceDocNbr"], invoice["Date"], invoice["DueDate"],
                                         invoice["Description"], invoice["AmountToPay"], invoice["AmountExpired"]));
-            lines.Add(string.Format("{0,-57} {1,12:N2} {2,12:N2}", "", client["InvoicesTotal"], client["InvoicesTotalExpired"]));
+            lines.Add(string.Format("{0,-58} {1,12:N2} {2,13:N2}", "", client["InvoicesTotal"], client["InvoicesTotalExpired"]));
             lines.Add("");
             AddLines(lines, "", text["ClosingText"]);
             return lines;

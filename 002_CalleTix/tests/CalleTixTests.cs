@@ -67,13 +67,18 @@ namespace CalleTix.Tests
         }
 
         [Fact]
-        public void SendMailsThePdfAndRecordsTheHistoryThatANewStartShowsMasked()
+        public void SendMailsThePdfWithTheSavedMailTextAndRecordsTheHistoryThatANewStartShowsMasked()
         {
             string folder = Ui.SampleFolder();
             Ui.SaveMailSettings(folder);
             DateTime start = DateTime.UtcNow;
             using (frmMain main = Tick(folder, 0, 2, 3))
             {
+                Ui.Run(() => Ui.Click(main, "simpleButtonMailTexts"), form =>
+                {
+                    Ui.Get<TextEdit>(form, "textEditSubjectNL").Text = "Aanmaning bewerkt";
+                    Ui.Click(form, "simpleButtonSave");
+                });
                 Assert.Empty(Ui.Run(() => Ui.Click(main, "simpleButtonSend")));
                 GridView view = Ui.Get<GridView>(main, "gridViewReminders");
                 Assert.Equal(new object[] { "Sent", "Queued", "Sent", "There is no reminder text for nbr: 1 in the language: DE" },
@@ -84,7 +89,7 @@ namespace CalleTix.Tests
             Assert.StartsWith("%PDF", File.ReadAllText(Path.Combine(folder, "PDF", pdfs[1])));
             List<string> mails = Ui.MailsSince(start);
             string mail = mails.Single(text => text.Contains("jan@peeters.example"));
-            Assert.Contains("Subject: Aanmaning", mail);
+            Assert.Contains("Subject: Aanmaning bewerkt", mail);
             Assert.Contains("name=" + pdfs[1], mail.Replace("\"", ""));
             Assert.Single(mails, text => text.Contains("marie@dupont.example"));
 
