@@ -91,14 +91,16 @@ namespace CalleTix.Tests
             }
         }
 
+        /// <summary>Runs xdotool again while it fails, as it can on a busy display (no connection, a window not yet there).</summary>
         private static string Xdotool(string arguments)
         {
-            using (Process xdotool = Process.Start(new ProcessStartInfo("xdotool", arguments) { UseShellExecute = false, RedirectStandardOutput = true }))
-            {
-                string output = xdotool.StandardOutput.ReadToEnd().Trim();
-                xdotool.WaitForExit();
-                return output;
-            }
+            while (true)
+                using (Process xdotool = Process.Start(new ProcessStartInfo("xdotool", arguments) { UseShellExecute = false, RedirectStandardOutput = true }))
+                {
+                    string output = xdotool.StandardOutput.ReadToEnd().Trim();
+                    xdotool.WaitForExit();
+                    if (xdotool.ExitCode == 0) return output;
+                }
         }
     }
 }
