@@ -78,6 +78,7 @@ namespace CalleTix
             finally
             {
                 oMailMessage.Dispose();
+                oSmtpClient.Dispose();
             }
             return true;
         }
@@ -86,7 +87,7 @@ namespace CalleTix
         {
             Regex re = new Regex(@"^([a-zA-Z0-9_\-\.]+)@((\[[0-9]{1,3}" +
                   @"\.[0-9]{1,3}\.[0-9]{1,3}\.)|(([a-zA-Z0-9\-]+\" +
-                  @".)+))([a-zA-Z]{2,4}|[0-9]{1,3})(\]?)$");
+                  @".)+))([a-zA-Z]{2,}|[0-9]{1,3})(\]?)$");
             if (re.IsMatch(inputEmail))
                 return (true);
             return (false);

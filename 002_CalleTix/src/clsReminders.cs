@@ -437,7 +437,7 @@ namespace CalleTix
                                 // the reminder is that same object, so later changes through
                                 // m_dictInvoices would show up in the last reminder read. A
                                 // reminder with no RemindedInvoices element keeps a null invoice
-                                // dictionary.
+                                // dictionary, which FillDataTables reads as no invoices.
                                 m_dictInvoices = new Dictionary<int, stInvoice>();
                                 m_dictInvoices.Clear();
 
@@ -706,7 +706,7 @@ namespace CalleTix
                 dr["Selected"] = false;
 
                 //Populate the RemindedInvoice dictionary to the class datatable
-                foreach (stInvoice clSInvoice in clSReminder.StRemindedInvoices.Values)
+                foreach (stInvoice clSInvoice in (clSReminder.StRemindedInvoices ?? new Dictionary<int, stInvoice>()).Values)
                 {
                     DataRow rowinv = this.dtInvoices.Rows.Add();
                     rowinv["InvoiceLine"] = clSInvoice.StInvoiceLine;

@@ -428,16 +428,15 @@ namespace CalleTix
                     }
                     else
                     {
-                        // Falls back to the highest ReminderNbr defined for the language, which
-                        // can be above or below MaxReminderNbr. With MaxReminderNbr 3, texts for 1
-                        // and 2 give 2, and texts for 1 and 5 give 5. Values are compared as
-                        // strings, so "9" wins over "10". With no texts for the language the
-                        // result is null, and the check below fails.
-                        myReminderNbrToUse = _clsReminderTexts.DtRemindersTexts.Select("Language = '" + myrow["Language"] + "'").Max(dr => (string)dr["ReminderNbr"]);
+                        // Falls back to the highest ReminderNbr below MaxReminderNbr defined for the
+                        // language, compared as numbers. With MaxReminderNbr 3, texts for 1 and 2
+                        // give 2, and texts for 1 and 5 give 1. With no lower text for the language
+                        // the result is null, and the check below fails.
+                        myReminderNbrToUse = _clsReminderTexts.DtRemindersTexts.Select("Language = '" + myrow["Language"] + "' AND Convert(ReminderNbr, 'System.Int32') < " + myrow["MaxReminderNbr"]).OrderBy(dr => Convert.ToInt32(dr["ReminderNbr"])).Select(dr => (string)dr["ReminderNbr"]).LastOrDefault();
                     };
 
-                    // Checked again because the fallback is null when the language has no texts at
-                    // all. Such rows get a status message but no PDF, no mail and no history
+                    // Checked again because the fallback is null when the language has no lower
+                    // text. Such rows get a status message but no PDF, no mail and no history
                     // entry.
                     if (_clsReminderTexts.DtRemindersTexts.Select("ReminderNbr = '" + myReminderNbrToUse + "' AND Language = '" + myrow["Language"] + "'").Count() > 0)
                     {
@@ -616,7 +615,7 @@ namespace CalleTix
                 }
                 else
                 {
-                    myReminderNbrToUse = _clsReminderTexts.DtRemindersTexts.Select("Language = '" + myFilteredDtReminders.Rows[0]["Language"] + "'").Max(dr => (string)dr["ReminderNbr"]);
+                    myReminderNbrToUse = _clsReminderTexts.DtRemindersTexts.Select("Language = '" + myFilteredDtReminders.Rows[0]["Language"] + "' AND Convert(ReminderNbr, 'System.Int32') < " + myFilteredDtReminders.Rows[0]["MaxReminderNbr"]).OrderBy(dr => Convert.ToInt32(dr["ReminderNbr"])).Select(dr => (string)dr["ReminderNbr"]).LastOrDefault();
                 };
 
                 if (_clsReminderTexts.DtRemindersTexts.Select("ReminderNbr = '" + myReminderNbrToUse + "' AND Language = '" + myFilteredDtReminders.Rows[0]["Language"] + "'").Count() > 0)

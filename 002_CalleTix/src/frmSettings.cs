@@ -93,8 +93,7 @@ namespace CalleTix
 
 			settings.SettingsLocation = this.SettingsLocation;
 
-			// The port text must parse as a whole number; Convert.ToInt32 throws on anything else,
-			// such as "abc", and the save handler only checks that the port is not empty.
+			// The save handler has checked that the port text parses as a whole number.
 			settings.SaveSettings(this.textEditMailFrom.EditValue.ToString(), this.textEditMailServer.EditValue.ToString(), Convert.ToInt32(this.textEditMailServerPort.EditValue.ToString()), this.textEditUsername.EditValue.ToString(), this.textEditPassword.EditValue.ToString(), this.checkEditSecureConnection.Checked);
 			MessageBox.Show("Settings Saved");
 		}
@@ -111,6 +110,12 @@ namespace CalleTix
 			if (this.textEditMailServerPort.Text.Length == 0)
 			{
 				MessageBox.Show("Mailserver Port is empty\r\nsave cancelled", "EasyMail", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+				return;
+			}
+			int intPort;
+			if (!int.TryParse(this.textEditMailServerPort.Text, out intPort))
+			{
+				MessageBox.Show("Mailserver Port is not a number\r\nsave cancelled", "EasyMail", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
 				return;
 			}
 			if (this.textEditUsername.Text.Length == 0)
@@ -294,9 +299,11 @@ namespace CalleTix
 			}
 			mail.UseSSL = this.checkEditSecureConnection.Checked;
 			int intPort;
-			// If TryParse fails, intPort is left at 0, so a port of "abc" reaches the mail object
-			// as 0.
-			int.TryParse(this.textEditMailServerPort.EditValue.ToString(), out intPort);
+			if (!int.TryParse(this.textEditMailServerPort.EditValue.ToString(), out intPort))
+			{
+				MessageBox.Show("Mailserver Port is not a number", "EasyMail", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+				return;
+			}
 			mail.ServerPort = intPort;
 
 			mail.Body = this.textEditMailText.EditValue.ToString();

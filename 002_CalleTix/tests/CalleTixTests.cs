@@ -71,6 +71,9 @@ namespace CalleTix.Tests
         {
             string folder = Ui.SampleFolder();
             Ui.SaveMailSettings(folder);
+            // A German text for the second reminder only: C004 at its first reminder has no text at or below it.
+            string texts = Path.Combine(folder, "PAReminderTexts.XML");
+            File.WriteAllText(texts, File.ReadAllText(texts).Replace("</PAReminderTexts>", "<PAReminderText><ReminderNbr>2</ReminderNbr><Language>DE</Language></PAReminderText></PAReminderTexts>"));
             DateTime start = DateTime.UtcNow;
             using (frmMain main = Tick(folder, 0, 2, 3))
             {
@@ -236,6 +239,14 @@ namespace CalleTix.Tests
                 Ui.Get<TextEdit>(settings, "textEditMailServer").EditValue = "127.0.0.1";
                 Assert.Equal(new[] { "Username is empty\r\nsave cancelled" }, Ui.Run(() => Ui.Click(settings, "simpleButtonSaveSettings")));
             }
+            using (frmSettings settings = OpenSettings(folder))
+            {
+                Ui.Get<TextEdit>(settings, "textEditMailServer").EditValue = "127.0.0.1";
+                Ui.Get<TextEdit>(settings, "textEditMailServerPort").EditValue = "abc";
+                Ui.Get<TextEdit>(settings, "textEditUsername").EditValue = "user";
+                Ui.Get<TextEdit>(settings, "textEditPassword").EditValue = "secret";
+                Assert.Equal(new[] { "Mailserver Port is not a number\r\nsave cancelled" }, Ui.Run(() => Ui.Click(settings, "simpleButtonSaveSettings")));
+            }
             Assert.DoesNotContain("127.0.0.1", File.ReadAllText(Path.Combine(folder, "PARSettings.xml")));
         }
 
@@ -314,12 +325,13 @@ namespace CalleTix.Tests
             File.WriteAllText(file, "<CalleTix><PACompany/><PAReminder><ClientCode>O'Neil</ClientCode><RemindedInvoices>" +
                 "<RemindedInvoice Nbr=\"1\"><ReminderNbr>3</ReminderNbr><AmountExpired>10,25</AmountExpired><AmountToPay>100,5</AmountToPay></RemindedInvoice>" +
                 "<RemindedInvoice Nbr=\"2\"><ReminderNbr>1</ReminderNbr><AmountExpired>0</AmountExpired><AmountToPay>20,25</AmountToPay></RemindedInvoice>" +
-                "</RemindedInvoices></PAReminder><PAReminder><ClientCode>C2</ClientCode><RemindedInvoices/></PAReminder></CalleTix>");
+                "</RemindedInvoices></PAReminder><PAReminder><ClientCode>C2</ClientCode><RemindedInvoices/></PAReminder><PAReminder><ClientCode>C3</ClientCode></PAReminder></CalleTix>");
             clsReminders reminders = new clsReminders();
             reminders.ReadXML(file);
             reminders.InitDataTables();
             Assert.Equal(new object[] { 120.75, 10.25, 3 }, new[] { "InvoicesTotal", "InvoicesTotalExpired", "MaxReminderNbr" }.Select(column => reminders.DtReminders.Rows[0][column]));
             Assert.Equal(new object[] { 0.0, 0.0, 0 }, new[] { "InvoicesTotal", "InvoicesTotalExpired", "MaxReminderNbr" }.Select(column => reminders.DtReminders.Rows[1][column]));
+            Assert.Equal(new object[] { 0.0, 0.0, 0 }, new[] { "InvoicesTotal", "InvoicesTotalExpired", "MaxReminderNbr" }.Select(column => reminders.DtReminders.Rows[2][column]));
         }
 
         [Fact]
