@@ -55,15 +55,15 @@ Public Class frmVIES
             File.Delete(fiInputFile.Directory.FullName & "\" & "SelbeTo.chk")
             File.Delete(fiInputFile.Directory.FullName & "\" & "SelbeTo.del")
 
-            ' The result file sits next to the input, e.g. "clients.txt" gives
+            ' The result file sits next to the input, e.g. "clients.txt" (or "clients.TXT") gives
             ' "clients_Result.txt". CheckAutoNbrs returns False only when the run is cancelled.
             ' That case deletes the result file and leaves SelbeTo.del, while success leaves
             ' SelbeTo.chk.
-            If CheckAutoNbrs(My.Application.CommandLineArgs(1), Replace(My.Application.CommandLineArgs(1), ".txt", "_Result.txt")) = False Then
-                File.Delete(Replace(My.Application.CommandLineArgs(1), ".txt", "_Result.txt"))
-                File.Create(fiInputFile.Directory.FullName & "\" & "SelbeTo.del")
+            If CheckAutoNbrs(My.Application.CommandLineArgs(1), Path.ChangeExtension(My.Application.CommandLineArgs(1), Nothing) & "_Result.txt") = False Then
+                File.Delete(Path.ChangeExtension(My.Application.CommandLineArgs(1), Nothing) & "_Result.txt")
+                File.Create(fiInputFile.Directory.FullName & "\" & "SelbeTo.del").Close()
             Else
-                File.Create(fiInputFile.Directory.FullName & "\" & "SelbeTo.chk")
+                File.Create(fiInputFile.Directory.FullName & "\" & "SelbeTo.chk").Close()
             End If
             Me.Close()
             Exit Sub
@@ -253,14 +253,14 @@ Public Class frmVIES
 
     Function CheckVatNbr(ByVal strVatNumber As String) As stVatNumberInfo
         ' Uppercases the input and drops every character that is not A-Z or 0-9, e.g. "be
-        ' 0123.456.789" becomes "BE0123456789". At least two characters must remain, or Substring
-        ' below throws.
+        ' 0123.456.789" becomes "BE0123456789". A shorter number gives what it has, and the
+        ' service answers it with a fault.
         Dim localVatNumber As String = System.Text.RegularExpressions.Regex.Replace(strVatNumber.ToUpper, "[^A-Z0-9]", "")
         Dim vatNumberService As New Exact.Web.Search.EU.checkVatService
         ' The first two characters are the country code and the rest is the number, e.g. "BE" and
         ' "0123456789".
-        Dim vatNumberCountry As String = localVatNumber.Substring(0, 2)
-        Dim vatNumberValue As String = localVatNumber.Substring(2)
+        Dim vatNumberCountry As String = Microsoft.VisualBasic.Left(localVatNumber, 2)
+        Dim vatNumberValue As String = Mid(localVatNumber, 3)
 
         Dim isValid As Boolean = False
         Dim name As String = String.Empty
@@ -394,7 +394,7 @@ Public Class frmVIES
                         'First line is street
                         street = arrAddress(0)
                         'Second line is PostalCode and City stucture is "FI-xxxxx Postcity, FINLAND"
-                        postalCode = arrAddress(1).Substring(0, arrAddress(1).IndexOf(" ")).Substring(4)
+                        postalCode = arrAddress(1).Substring(0, arrAddress(1).IndexOf(" ")).Substring(3)
                         city = arrAddress(1).Substring(arrAddress(1).IndexOf(" ") + 1).Replace(", FINLAND", "")
                     Case "FR" ' France
                         ' info is not hold by vies
@@ -402,6 +402,8 @@ Public Class frmVIES
                         'Name has to be filled by separate Address Tracking
                         uVatNumberInfo.Name = name
                         Dim arrAddress As String() = Split(street1, vbLf)
+                        'Six lines, the missing last ones empty
+                        ReDim Preserve arrAddress(Math.Max(5, UBound(arrAddress)))
 
                         'First lines are street
                         street = String.Format("{0} {1} {2}", arrAddress(0), arrAddress(1), arrAddress(2))

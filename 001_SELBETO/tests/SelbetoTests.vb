@@ -19,6 +19,7 @@ Public Class StartTests
     <Fact>
     Public Sub ServiceFaultShowsItsMessageAndCountsAsNotValid()
         Assert.Equal({"INVALID_INPUT", "QQ123 is not valid"}, ProgramRun.Start(False, "EN", "QQ123"))
+        Assert.Equal({"INVALID_INPUT", "B is not valid"}, ProgramRun.Start(False, "EN", "B"))
     End Sub
 
     <Fact>
@@ -51,6 +52,11 @@ Public Class StartTests
         Assert.False(File.Exists(Path.Combine(folder, "clients_Result.txt")))
         Assert.False(File.Exists(Path.Combine(folder, "SelbeTo.chk")))
         Assert.True(File.Exists(Path.Combine(folder, "SelbeTo.del")))
+        ' An input whose extension is not lowercase ".txt" stays.
+        Dim upper As String = Path.Combine(folder, "others.TXT")
+        File.WriteAllText(upper, "C001|BE0123456749" & vbCrLf)
+        Assert.Empty(ProgramRun.Start(True, "AUTOCHECK", upper))
+        Assert.True(File.Exists(upper))
     End Sub
 
     <Fact>
@@ -81,6 +87,8 @@ Public Class CheckVatNbrTests
     <InlineData("DK12345678", "Hansen ApS|Vestergade 3||8000| Aarhus C|DK")>
     <InlineData("EE100123456", "Tamm OU|Tartu mnt 2 ||10115| Tallinn|EE")>
     <InlineData("EL123456789", "|||||GR")>
+    <InlineData("FI12345678", "Virtanen Oy|Mannerheimintie 1||00100|Helsinki|FI")>
+    <InlineData("GB123456789", "Abbey Ltd|1 Abbey Road Flat 2 Westminster|||London|GB")>
     <InlineData("HU12345678", "Kovacs Kft| Fo utca 1||1011|Budapest|HU")>
     <InlineData("LV40003012345", "SIA Berzs|Brivibas iela 10||1050| Riga|LV")>
     <InlineData("PT501234567", "Silva Lda|Rua Augusta 100|2 Andar|1100-053| Lisboa|PT")>
