@@ -76,8 +76,9 @@ namespace TordeDorNetworkService
                     //Give time for file to complete save process in client
                     System.Threading.Thread.Sleep(25);
                     // Renaming the test file to the OK name is the signal clients poll for to
-                    // learn the service is alive.
-                    File.Move(strWorkingDirectory + "\\TordeDorTestService.txt", strWorkingDirectory + "\\TordeDorTestServiceOK.txt");
+                    // learn the service is alive. A file the client still holds is left as it is.
+                    try { File.Move(strWorkingDirectory + "\\TordeDorTestService.txt", strWorkingDirectory + "\\TordeDorTestServiceOK.txt"); }
+                    catch (IOException) { }
                 }
 
                 // The P.txt and OK.txt names are excluded because the service's own renames raise
@@ -113,8 +114,9 @@ namespace TordeDorNetworkService
             // ".txt" in the name, not only the ending.
             _fileNameStatus = _fileInfo.Directory.ToString() + "\\" + _fileInfo.Name.Replace(".txt", "P.txt");
             // Moving to the P name marks the request as taken, and the filter in OnChanged keeps
-            // it from being picked up twice.
-            File.Move(strFullPath, _fileNameStatus);
+            // it from being picked up twice. A file the client still holds is not taken.
+            try { File.Move(strFullPath, _fileNameStatus); }
+            catch (IOException) { return; }
 
             // Passes the original name, not the P name, so the result file is named after the
             // client's request.
@@ -166,7 +168,8 @@ namespace TordeDorNetworkService
             // files alike, but blank lines no longer count as positions.
             _strTokens = _strData.Split(new[] { '\r', '\n' }, System.StringSplitOptions.RemoveEmptyEntries);
 
-            // A file with fewer than two non-empty lines throws here.
+            // A file with fewer than two non-empty lines starts nothing.
+            if (_strTokens.Length < 2) return;
             _reportType = _strTokens[0];
             _i1 = _strTokens[1].IndexOf("=") + 1;
             _pathYear = _strTokens[1].Substring(_i1);
@@ -203,8 +206,7 @@ namespace TordeDorNetworkService
             if (!_switchValues.All(IsPlainSwitchValue)) return;
 
             string strParameters = string.Empty;
-            // Any type other than these two leaves the parameters empty, yet the engine is still
-            // started below.
+            // Any type other than these two leaves the parameters empty, and nothing is started.
             if (_reportType == "HistoryClients")
             {
                 strParameters = Directory.GetCurrentDirectory()
@@ -244,7 +246,8 @@ namespace TordeDorNetworkService
 
             // The engine is looked up beside this assembly, while the library path above comes
             // from the process's current directory.
-            Process.Start(Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location) + "\\Omnis.exe", strParameters);
+            if (strParameters.Length == 0) return;
+            Process.Start(Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location) + "\\Omnis.exe", strParameters)?.Dispose();
         }
 
         /// <summary>

@@ -47,5 +47,11 @@ namespace TordeDorNetworkService.Tests
         {
             Assert.Null(Perform("HistoryClients\r\nDataFile=/d/2026.df1\r\n" + line + "\r\n", 2));
         }
+
+        [Fact]
+        public void FileOfOneLineStartsNothing()
+        {
+            Assert.Null(Perform("HistoryClients\r\n", 2));
+        }
     }
 }
