@@ -164,11 +164,12 @@ namespace SELBENOR.TordeDorTool
         
         /// <summary>
         /// forInfo selects Information severity, which only marks fields, or Critical severity,
-        /// which makes Validate fail on blank fields. Each call replaces the provider, so rules
-        /// from earlier calls are dropped.
+        /// which makes Validate fail on blank fields. Each call disposes and replaces the provider,
+        /// so rules and marks from earlier calls are dropped.
         /// </summary>
         private void AddFormValidationRules(bool forInfo)
         {
+            dxValidationProvider?.Dispose();
             dxValidationProvider = new DXValidationProvider();
             dxValidationProvider.ValidationMode = DevExpress.XtraEditors.DXErrorProvider.ValidationMode.Manual;
 

@@ -66,5 +66,11 @@ namespace DevExpress.XtraEditors.DXErrorProvider
 
         public void BeginInit() { }
         public void EndInit() { }
+
+        protected override void Dispose(bool disposing)
+        {
+            if (disposing) errorProvider.Dispose();
+            base.Dispose(disposing);
+        }
     }
 }
