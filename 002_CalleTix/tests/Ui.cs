@@ -83,10 +83,16 @@ namespace CalleTix.Tests
             ProcessStartInfo info = new ProcessStartInfo("mono", "\"" + Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CalleTix.exe") + "\" " + arguments) { UseShellExecute = false };
             using (Process program = Process.Start(info))
             {
-                string[] geometry = Xdotool("search --sync --onlyvisible --name \"^" + expectedTitle + "$\" getwindowgeometry --shell").Split('\n');
-                Func<string, int> value = key => int.Parse(geometry.Single(line => line.StartsWith(key + "=")).Substring(key.Length + 1));
-                Xdotool(string.Format("mousemove --window {0} {1} {2} click 1", value("WINDOW"), value("WIDTH") / 2, value("HEIGHT") - 22));
-                Assert.True(program.WaitForExit(30000));
+                // A box that is still being laid out when it first shows can miss the click, so it is clicked again.
+                for (int click = 0; click < 3 && !program.WaitForExit(click * 10000); click++)
+                {
+                    string[] geometry = Xdotool("search --sync --onlyvisible --name \"^" + expectedTitle + "$\" getwindowgeometry --shell").Split('\n');
+                    Func<string, int> value = key => int.Parse(geometry.Single(line => line.StartsWith(key + "=")).Substring(key.Length + 1));
+                    Xdotool(string.Format("mousemove --window {0} {1} {2} click 1", value("WINDOW"), value("WIDTH") / 2, value("HEIGHT") - 22));
+                }
+                bool exited = program.WaitForExit(30000);
+                if (!exited) program.Kill();
+                Assert.True(exited);
                 return program.ExitCode;
             }
         }
