@@ -62,7 +62,7 @@ namespace CalleTix
                 oMailMessage.Attachments.Add(new Attachment(sAttachment));
             }
 
-            oSmtpClient.Credentials = (ICredentialsByHost)new NetworkCredential(this.UserName, this.Password);
+            oSmtpClient.Credentials = new NetworkCredential(this.UserName, this.Password);
             oSmtpClient.EnableSsl = this.UseSSL;
             oMailMessage.IsBodyHtml = this.UseHTML;
             this.ErrorMessage = string.Empty;

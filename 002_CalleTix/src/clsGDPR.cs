@@ -15,7 +15,6 @@ namespace CalleTix
         #region Private local procedures
         public string Decrypt(string strEncryptedValue)
         {
-            string functionReturnValue = string.Empty;
             string v_temp = string.Empty;
             string v_result = string.Empty;
             string h_result = string.Empty;
@@ -43,7 +42,6 @@ namespace CalleTix
             i = 0;
             while (i < il)
             {
-                strWord = v_temp.Substring(i, 1);
                 b = encodedBytes[i];
                 long.TryParse(b.ToString(), out l);
                 if (l == 1) { l = 257; }
@@ -58,22 +56,18 @@ namespace CalleTix
                 ii -= 1;
             }
 
-            functionReturnValue = h_result;
-            return functionReturnValue;
+            return h_result;
         }
 
         public string Encrypt(string strDecryptedValue)
         {
-            string functionReturnValue = string.Empty;
             string strPacked = string.Empty;
             string v_temp = string.Empty;
-            string v_result = string.Empty;
             int i = 0;
             int il = 0;
             byte b = 0;
             long l = 0;
             string strWord = string.Empty;
-            string strCoded = string.Empty;
 
             byte[] encodedBytes = Encoding.ASCII.GetBytes(strDecryptedValue);
 
@@ -81,7 +75,6 @@ namespace CalleTix
             i = 0;
             while (i < il)
             {
-                strWord = strDecryptedValue.Substring(i, 1);
                 b = encodedBytes[i];
                 long.TryParse(b.ToString(), out l);
                 if (l == 256) { l = 0; }
@@ -97,8 +90,7 @@ namespace CalleTix
                 i -= 1;
             }
 
-            functionReturnValue = v_temp;
-            return functionReturnValue;
+            return v_temp;
         }
 
         public void ReadXML(string strXMLFilename)

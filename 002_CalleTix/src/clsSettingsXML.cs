@@ -203,34 +203,34 @@ namespace CalleTix
             {
                 // The node written is the same kind of value the matching XPath in GetSettings
                 // reads, so these paths must stay in step with those.
-                XmlNode MailFromNode = document.SelectSingleNode(@"//MailSettings/MailFrom");
-                MailFromNode.InnerText = pMailFrom;
+                XmlNode settingNode = document.SelectSingleNode(@"//MailSettings/MailFrom");
+                settingNode.InnerText = pMailFrom;
 
-                MailFromNode = document.SelectSingleNode(@"//MailSettings/ServerName");
-                MailFromNode.InnerText = pServerName;
+                settingNode = document.SelectSingleNode(@"//MailSettings/ServerName");
+                settingNode.InnerText = pServerName;
 
-                MailFromNode = document.SelectSingleNode(@"//MailSettings/ServerPort");
+                settingNode = document.SelectSingleNode(@"//MailSettings/ServerPort");
                 // The port is written with the current culture's int formatting and read back with
                 // int.TryParse, so a value that fails to parse falls back to 25.
-                MailFromNode.InnerText = pServerPort.ToString();
+                settingNode.InnerText = pServerPort.ToString();
 
-                MailFromNode = document.SelectSingleNode(@"//MailSettings/ServerSecure");
+                settingNode = document.SelectSingleNode(@"//MailSettings/ServerSecure");
                 if (pServerSecure)
                 {
-                    MailFromNode.InnerText = "1";
+                    settingNode.InnerText = "1";
                 }
                 else
                 {
-                    MailFromNode.InnerText = "0";
+                    settingNode.InnerText = "0";
                 }
 
-                MailFromNode = document.SelectSingleNode(@"//MailSettings/UserName");
+                settingNode = document.SelectSingleNode(@"//MailSettings/UserName");
                 // Values are encrypted before saving so that GetSettings can decrypt them; storing
                 // plain text here would break that read.
-                MailFromNode.InnerText = ClsCryptography.EncryptText(pUserName);
+                settingNode.InnerText = ClsCryptography.EncryptText(pUserName);
 
-                MailFromNode = document.SelectSingleNode(@"//MailSettings/Password");
-                MailFromNode.InnerText = ClsCryptography.EncryptText(pPassword);
+                settingNode = document.SelectSingleNode(@"//MailSettings/Password");
+                settingNode.InnerText = ClsCryptography.EncryptText(pPassword);
 
                 document.Save(GetSettingsLocation());
             }

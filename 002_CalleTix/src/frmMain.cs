@@ -144,7 +144,7 @@ namespace CalleTix
         private void InitHistory()
         {
             //Grid History
-            InitDAL(@_clsSettings.SettingsLocation + @"\PAReminderHistory.XML");
+            InitDAL(_clsSettings.SettingsLocation + @"\PAReminderHistory.XML");
             // Order matters. The GDPR grid copies its rows from gridViewHistory, so the history
             // collection must be loaded first, and masking is applied to that copy afterwards.
             InitDataGridHistory();
@@ -173,8 +173,7 @@ namespace CalleTix
         {
             // The XmlDataSet provider keeps the history in a single XML file. It must not be
             // read-only because AddMailToHistory saves to it.
-            string connectionString = "XpoProvider=XmlDataSet" + ";Data Source=" + strFilename + ";Read Only=false";
-            return connectionString;
+            return "XpoProvider=XmlDataSet" + ";Data Source=" + strFilename + ";Read Only=false";
         }
 
         /// <summary>
@@ -358,9 +357,9 @@ namespace CalleTix
         /// </summary>
         private void SendMails()
         {
-            string strIncomingServerName = string.Empty;
+            string strMailFrom = string.Empty;
             string strOutGoingServerName = string.Empty;
-            int strServerPort = 25;
+            int intServerPort = 25;
             string strMailUserName = string.Empty;
             string strMailPassword = string.Empty;
             bool blnUseSSL = false;
@@ -368,10 +367,10 @@ namespace CalleTix
 
             //Main instance
             clsEasyMail ml = new clsEasyMail();
-            _clsSettings.GetSettings(ref strIncomingServerName, ref strOutGoingServerName, ref strServerPort, ref strMailUserName, ref strMailPassword, ref blnUseSSL);
+            _clsSettings.GetSettings(ref strMailFrom, ref strOutGoingServerName, ref intServerPort, ref strMailUserName, ref strMailPassword, ref blnUseSSL);
 
             //Init Mailtexts
-            if (strIncomingServerName.Length == 0 || strOutGoingServerName.Length == 0 || strMailUserName.Length == 0 || strMailPassword.Length == 0 )
+            if (strMailFrom.Length == 0 || strOutGoingServerName.Length == 0 || strMailUserName.Length == 0 || strMailPassword.Length == 0 )
             {
                 // A warning exists only for NL, FR and EN. For any other language the method
                 // returns without a message.
@@ -472,12 +471,12 @@ namespace CalleTix
                         ml.AttachmentList.Clear();
                         ml.AttachmentList.Add(fi.DirectoryName + @"\" + @"PDF" + @"\" + strCurrentPDF);
                         ml.ToEmail = myrow["Email"].ToString();
-                        // Both the sender address and the sender name come from the incoming
-                        // server setting.
-                        ml.FromEmail = strIncomingServerName;
-                        ml.FromName = strIncomingServerName;
+                        // Both the sender address and the sender name come from the MailFrom
+                        // setting.
+                        ml.FromEmail = strMailFrom;
+                        ml.FromName = strMailFrom;
                         ml.OutGoingServerName = strOutGoingServerName;
-                        ml.ServerPort = strServerPort;
+                        ml.ServerPort = intServerPort;
                         ml.UseSSL = blnUseSSL;
                         ml.UserName = strMailUserName;
                         ml.Password = strMailPassword;
@@ -528,7 +527,7 @@ namespace CalleTix
                         // Runs for both Sent and Error, so failed sends are recorded too. It must
                         // come after Status is set because the history entry copies Status from
                         // the row.
-                        AddMailToHistory(myrow, strIncomingServerName, strCurrentPDF);
+                        AddMailToHistory(myrow, strMailFrom, strCurrentPDF);
                     }
                     else
                     {
@@ -678,7 +677,7 @@ namespace CalleTix
             //Get current username (and domain).
             //https://msdn.microsoft.com/en-us/library/system.security.principal.windowsidentity.getcurrent(v=vs.110).aspx
             string myUsername = WindowsIdentity.GetCurrent().Name;
-            string myMachinename = System.Environment.MachineName.ToString();
+            string myMachinename = System.Environment.MachineName;
             string myPDF = string.Empty;
             myPDF = Convert.ToBase64String(System.IO.File.ReadAllBytes(_clsSettings.SettingsLocation + @"\" + @"PDF" + @"\" + strCurrentPDF));
 

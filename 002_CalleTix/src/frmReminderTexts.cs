@@ -66,7 +66,7 @@ namespace CalleTix
         }
 
 
-        #region Bing IDE
+        #region Windows Form Designer generated code
         private void InitializeComponent()
         {
             this.gridControlReminderTexts = new DevExpress.XtraGrid.GridControl();
