@@ -63,10 +63,10 @@ namespace TordeDorNetworkService
             XmlDocument xmlDocument = GetSettingsXmlDocument();
             if (xmlDocument != null)
             {
-                XmlNode _enableXmlNode = xmlDocument.SelectSingleNode(xPathExpression);
+                XmlNode _networkPathNode = xmlDocument.SelectSingleNode(xPathExpression);
                 // Relies on the NetworkPath element being present; a settings file without it
                 // makes SelectSingleNode return null and this line throws.
-                pNetworkPath = _enableXmlNode.InnerText;
+                pNetworkPath = _networkPathNode.InnerText;
             }
         }
 
@@ -78,8 +78,8 @@ namespace TordeDorNetworkService
             XmlDocument xmlDocument = GetSettingsXmlDocument();
             if (xmlDocument != null)
             {
-                XmlNode _enableXmlNode = xmlDocument.SelectSingleNode(@"//PAService/NetworkPath");
-                _enableXmlNode.InnerText = pNetworkPath;
+                XmlNode _networkPathNode = xmlDocument.SelectSingleNode(@"//PAService/NetworkPath");
+                _networkPathNode.InnerText = pNetworkPath;
                 xmlDocument.Save(GetSettingsLocation());
             }
         }
