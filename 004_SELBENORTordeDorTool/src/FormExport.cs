@@ -70,7 +70,7 @@ namespace SELBENOR.TordeDorTool
             }
         }
 
-        private void simpleButton1_Click(object sender, EventArgs e)
+        private void simpleButtonExport_Click(object sender, EventArgs e)
         {
             Export();
         }
@@ -259,7 +259,7 @@ namespace SELBENOR.TordeDorTool
             this.simpleButtonExport.Size = new System.Drawing.Size(75, 23);
             this.simpleButtonExport.TabIndex = 6;
             this.simpleButtonExport.Text = "Export";
-            this.simpleButtonExport.Click += new System.EventHandler(this.simpleButton1_Click);
+            this.simpleButtonExport.Click += new System.EventHandler(this.simpleButtonExport_Click);
             this.buttonEditDatafileLocation.Location = new System.Drawing.Point(117, 23);
             this.buttonEditDatafileLocation.Name = "buttonEditDatafileLocation";
             this.buttonEditDatafileLocation.Properties.Buttons.AddRange(new DevExpress.XtraEditors.Controls.EditorButton[] {
